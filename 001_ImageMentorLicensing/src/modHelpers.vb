@@ -14,7 +14,7 @@ Public Module modHelpers
                                                    "kernel32.dll" Alias _
                                     "GetVolumeInformationA" (ByVal lpRootPathName As _
                                     String, ByVal lpVolumeNameBuffer As String, ByVal _
-                                    nVolumeNameSize As Integer, lpVolumeSerialNumber As _
+                                    nVolumeNameSize As Integer, ByRef lpVolumeSerialNumber As _
                                     Long, lpMaximumComponentLength As Long, _
                                     lpFileSystemFlags As Long, ByVal lpFileSystemNameBuffer _
                                     As String, ByVal nFileSystemNameSize As Long) As Long
@@ -559,7 +559,7 @@ L0:
 
         If strTestUrl = vbNullString Then Return False
 
-        strURL = ParseDomain(strDomainUrl)
+        strURL = UCase(ParseDomain(strDomainUrl))
 
         If UCase(ParseDomain(strTestUrl)) = strURL Then
             Return True

@@ -327,7 +327,7 @@ Public Class Form1
                 End If
             ElseIf optPageSeperation_NumLines.Checked = True Then
                 'Seperate using max lines
-                If iLineCount = Me.txtNumLines.Value - 1 Then
+                If iLineCount = Me.txtNumLines.Value Then
                     'Page seperator found, check to see if we already have things ready to go
                     bGoodToWrite = True
                     bPageDone = True
@@ -377,16 +377,16 @@ Public Class Form1
                 'We need to write out the current page.
                 'First construct the output filename.
                 strFilename = Me.txtOutputFolder.Text
-                ' Either slash is accepted as an existing separator; otherwise a backslash is
-                ' added.
+                ' Either slash is accepted as an existing separator; otherwise the platform's
+                ' separator is added.
                 If strFilename.EndsWith("\") = False And strFilename.EndsWith("/") = False Then
                     'Doesn't end with a slash, lets make sure for next iteration we add it
-                    strFilename = strFilename & "\"
+                    strFilename = strFilename & IO.Path.DirectorySeparatorChar
                 End If
 
                 strFilename = strFilename & Me.txtFilename_Prefix.Text
                 ' The page number is zero-padded to the chosen width. With width 6, page 12
-                ' becomes "000012"; a longer number is not cut. Example name: folder, "\", prefix,
+                ' becomes "000012"; a longer number is not cut. Example name: folder, separator, prefix,
                 ' "000012", suffix, then the extension.
                 strFilename = strFilename & Format(nPageCount, New String("0", Convert.ToInt32(Me.txtPageCountLength.Value)))
                 strFilename = strFilename & Me.txtFilename_Suffix.Text
@@ -407,6 +407,7 @@ Public Class Form1
                     Case "JPG"
                         iciInfo = GetEncoderInfo("image/jpeg")
                         strExt = ".JPG"
+                        b.Save(strFilename + strExt, ImageFormat.Jpeg)
 
                     Case "TIF"
                         iciInfo = GetEncoderInfo("image/tiff")
@@ -600,6 +601,9 @@ Public Class Form1
         ElseIf optPageSeperation_BeforeString.Checked = True Then
             Print(iDef, "Page Seperation:Before" & vbCrLf)
             Print(iDef, "Page Seperater:" & txtSeperationString.Text & vbCrLf)
+        ElseIf optPageSeperation_NumLines.Checked = True Then
+            Print(iDef, "Page Seperation:Lines" & vbCrLf)
+            Print(iDef, "Page Lines:" & txtNumLines.Value & vbCrLf)
         Else
             Print(iDef, "Page Seperation:FF" & vbCrLf)
         End If
@@ -613,12 +617,12 @@ Public Class Form1
         Print(iDef, "Font Size:" & txtPreview.Font.Size & vbCrLf)
         ' The style is written as its numeric value, which LoadDefinition reads back with Val.
         Print(iDef, "Font Style:" & txtPreview.Font.Style & vbCrLf)
-        Print(iDef, "Font Color:" & txtPreview.ForeColor.ToString() & vbCrLf)
+        Print(iDef, "Font Color:" & txtPreview.ForeColor.ToArgb() & vbCrLf)
 
         Print(iDef, "Overlay:" & txtFormOverlay.Text & vbCrLf)
         Print(iDef, "Top Offset:" & txtTopOffset.Value & vbCrLf)
         Print(iDef, "Left Offset:" & txtLeftOffset.Value & vbCrLf)
-        Print(iDef, "Background Color:" & picBackColor.BackColor.ToString() & vbCrLf)
+        Print(iDef, "Background Color:" & picBackColor.BackColor.ToArgb() & vbCrLf)
 
         Print(iDef, "Output Folder:" & txtOutputFolder.Text & vbCrLf)
 
@@ -679,7 +683,12 @@ Public Class Form1
                                 optPageSeperation_BeforeString.Checked = True
                             Case "FF"
                                 optPageSeperation_FF.Checked = True
+                            Case "LINES"
+                                optPageSeperation_NumLines.Checked = True
                         End Select
+
+                    Case "PAGE LINES"
+                        txtNumLines.Text = strContainer(1)
 
                     Case "PAGE SEPERATER"
                         txtSeperationString.Text = strContainer(1)
@@ -707,7 +716,7 @@ Public Class Form1
                         iFontStyle = Val(strContainer(1))
 
                     Case "FONT COLOR"
-                        cFontColor = Color.FromName(strContainer(1))
+                        cFontColor = Color.FromArgb(Val(strContainer(1)))
 
 
                     Case "OVERLAY"
@@ -720,7 +729,7 @@ Public Class Form1
                         txtLeftOffset.Text = strContainer(1)
 
                     Case "BACKGROUND COLOR"
-                        picBackColor.BackColor = Color.FromName(strContainer(1))
+                        picBackColor.BackColor = Color.FromArgb(Val(strContainer(1)))
 
                     Case "OUTPUT FOLDER"
                         txtOutputFolder.Text = strContainer(1)

@@ -1,0 +1,10 @@
+Public Class frmPreview
+
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+    End Sub
+
+End Class
