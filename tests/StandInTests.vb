@@ -43,19 +43,20 @@ Public Class StandInTests
     <Fact>
     Public Sub AFailingHelperSubmitsItsReportWhenAsked()
         StartWeb()
-        Dim ui As New UiDriver
-        Dim strName As String = "", strValue As String = ""
-        ui.ThenClick("Yes").ThenClick("OK")
-        SplitMetaTag("<meta name=""description content=x", strName, strValue)
-        Assert.Equal("Submission was successful.", ui.Messages(1))
+        UiDriver.OnUiThread(Sub()
+                                Dim ui As New UiDriver
+                                Dim strName As String = "", strValue As String = ""
+                                ui.ThenClick("Yes").ThenClick("OK")
+                                SplitMetaTag("<meta name=""description content=x", strName, strValue)
+                                Assert.Equal("Submission was successful.", ui.Messages(1))
+                            End Sub)
         Assert.Contains("SplitMetaTag", IO.File.ReadAllText(strReports))
-
 
         ' With no report address set (a program whose .config has none) the report fails.
         Dim adsSetup As New AppDomainSetup With {.ApplicationBase = AppDomain.CurrentDomain.BaseDirectory, .ConfigurationFile = IO.Path.Combine(strWork, "none.config")}
         IO.File.WriteAllText(adsSetup.ConfigurationFile, "<configuration/>")
         Dim adNoAddress As AppDomain = AppDomain.CreateDomain("NoReportAddress", Nothing, adsSetup)
-        adNoAddress.DoCallBack(AddressOf SubmitWithNoAddress)
+        UiDriver.OnUiThread(Sub() adNoAddress.DoCallBack(AddressOf SubmitWithNoAddress))
         Assert.Equal("Submission failed.", adNoAddress.GetData("Answer"))
         AppDomain.Unload(adNoAddress)
     End Sub
