@@ -3,7 +3,7 @@ Imports ImageMentorLicensing
 ''' <summary>The helpers of modHelpers as a caller uses them: text, URLs, files, database and served pages.</summary>
 Public Class HelperTests
 
-    Private Const GOOGLE As String = "http://www.google.com/search?hl=en&q=link:"
+    Private Const strLinkSearchUrl As String = "http://www.google.com/search?hl=en&q=link:"
 
     Private Shared Function Scalar(ByVal strCon As String, ByVal strSql As String) As Object
         Dim con As New ADODB.Connection
@@ -212,7 +212,7 @@ Public Class HelperTests
         Assert.Equal(1230.0, GetGooglePageCount("http://www.l13.example/page.html"))
 
         Dim strCon As String = NewDatabase()
-        Dim strSearch As String = GOOGLE & "http://www.l13.example&num=100"
+        Dim strSearch As String = strLinkSearchUrl & "http://www.l13.example&num=100"
         ServePage(strSearch, "Results <b>1</b> - <b>100</b> of about <b>2,500</b> linking to it.")
         Assert.Equal(2500L, GetLinkCount("http://www.l13.example/index.html", strCon))
         Assert.Equal(2500L, CLng(Scalar(strCon, "select numlinks from urls where url='http://www.l13.example'")))
@@ -224,7 +224,7 @@ Public Class HelperTests
 
         ' An old row is counted again: numlinks is updated and lastparsed written as a date.
         Exec(strCon, "insert into urls(url, numlinks, lastparsed) values('http://www.old13.example', 5, '2000-01-01 00:00:00')")
-        ServePage(GOOGLE & "http://www.old13.example&num=100", "Results <b>1</b> - <b>10</b> of about <b>42</b> linking to it.")
+        ServePage(strLinkSearchUrl & "http://www.old13.example&num=100", "Results <b>1</b> - <b>10</b> of about <b>42</b> linking to it.")
         Assert.Equal(42L, GetLinkCount("http://www.old13.example/a.html", strCon))
         Assert.Equal(42L, CLng(Scalar(strCon, "select numlinks from urls where url='http://www.old13.example'")))
         Dim dtParsed As Date = CDate(Scalar(strCon, "select lastparsed from urls where url='http://www.old13.example'"))
@@ -238,12 +238,12 @@ Public Class HelperTests
         Dim strCon As String = NewDatabase()
         Dim strUrl As String = "http://www.l14.example"
         Exec(strCon, "insert into searchengines(domain) values('dir14.example')")
-        ServePage(GOOGLE & strUrl & "&num=100", "Results <b>1</b> - <b>4</b> of about <b>4</b> linking to it.")
-        ServePage(GOOGLE & strUrl & "&num=100&start=0", "<a href=/nav.html>Nav</a> Google Images" &
+        ServePage(strLinkSearchUrl & strUrl & "&num=100", "Results <b>1</b> - <b>4</b> of about <b>4</b> linking to it.")
+        ServePage(strLinkSearchUrl & strUrl & "&num=100&start=0", "<a href=/nav.html>Nav</a> Google Images" &
                   " <a href=""http://www.l14.example/two.html"">Own</a> <a href=""http://www.ext14.example/"">Ext</a>" &
                   " <a href=""/search?q=cache:x"">Cached</a> <a href=""http://www.dir14.example/Top/"">Dir</a>" &
                   " <img src=/nav_next.gif> <form action=/search> <a href=""http://www.after14.example/"">After</a>")
-        ServePage(GOOGLE & strUrl & "&num=100&start=100", "Google Images <a href=""http://www.ext14b.example/"">Ext</a> <form action=/search>")
+        ServePage(strLinkSearchUrl & strUrl & "&num=100&start=100", "Google Images <a href=""http://www.ext14b.example/"">Ext</a> <form action=/search>")
         Dim lngInternal, lngExternal, lngDirs As Long
         GetRankingDetails(strUrl, strCon, lngInternal, lngExternal, lngDirs)
         Assert.Equal({1L, 2L, 1L}, {lngInternal, lngExternal, lngDirs})
@@ -309,14 +309,14 @@ Public Class HelperTests
     <Fact>
     Public Sub SearchPagesWithoutACount()
         Dim strCon As String = NewDatabase()
-        ServePage(GOOGLE & "http://www.none.example&num=100", "Sorry.<br>No pages were found containing <b>link:none</b>.")
+        ServePage(strLinkSearchUrl & "http://www.none.example&num=100", "Sorry.<br>No pages were found containing <b>link:none</b>.")
         Assert.Equal(0L, GetLinkCount("http://www.none.example", strCon))
-        ServePage(GOOGLE & "http://www.one.example&num=100", "Showing web page information for <b>one.example</b>")
+        ServePage(strLinkSearchUrl & "http://www.one.example&num=100", "Showing web page information for <b>one.example</b>")
         Assert.Equal(1L, GetLinkCount("http://www.one.example", strCon))
-        ServePage(GOOGLE & "http://www.err.example&num=100", "<H1>Server Error</H1>")
+        ServePage(strLinkSearchUrl & "http://www.err.example&num=100", "<H1>Server Error</H1>")
         Assert.Equal(-1L, GetLinkCount("http://www.err.example", strCon))
         ' A stored -1 is never taken from the cache.
-        ServePage(GOOGLE & "http://www.err.example&num=100", "Results <b>1</b> - <b>3</b> of about <b>3</b>")
+        ServePage(strLinkSearchUrl & "http://www.err.example&num=100", "Results <b>1</b> - <b>3</b> of about <b>3</b>")
         Assert.Equal(3L, GetLinkCount("http://www.err.example", strCon))
         Assert.Equal(-1L, GetLinkCount("http://www.google.com/about", strCon))
         Assert.Equal(1L, CLng(Scalar(strCon, "select count(*) from urls where url='http://www.err.example'")))
