@@ -13,14 +13,16 @@ Friend Module TestEnv
     Friend ReadOnly strWork As String = Path.Combine(Path.GetTempPath(), "security-tests-" & Process.GetCurrentProcess().Id)
     Friend ReadOnly strPages As String = Path.Combine(strWork, "pages")
     Friend ReadOnly strReports As String = Path.Combine(strWork, "reports.txt")
-    Private lngPort As Integer = 0
+    Private bWebStarted As Boolean = False
 
     ''' <summary>Starts the stand-in once, on the port of the settings, and points the proxy at it.</summary>
     Friend Sub StartWeb()
-        If lngPort <> 0 Then Exit Sub
+        If bWebStarted Then Exit Sub
+        Dim lngPort As Integer = New Uri(ConfigurationManager.AppSettings("ErrorReportUrl")).Port
         Directory.CreateDirectory(strPages)
-        lngPort = web.WebStandIn.Start(New Uri(ConfigurationManager.AppSettings("ErrorReportUrl")).Port, strPages, strReports)
+        web.WebStandIn.Start(lngPort, strPages, strReports)
         WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & lngPort)
+        bWebStarted = True
     End Sub
 
     Friend Sub ServePage(ByVal strUrl As String, ByVal strHtml As String)

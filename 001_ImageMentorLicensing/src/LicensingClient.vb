@@ -1,6 +1,4 @@
 Imports System.Collections.Specialized
-Imports System.Configuration
-Imports System.Net
 
 ''' <summary>
 ''' The evaluation and registration check that a product starts behind. The evaluation runs from
@@ -80,23 +78,14 @@ Public Class LicensingClient
 
     ' The server's address is the appSettings key "LicenseServerUrl" of the program's .config.
     Private Function CheckKey(ByVal strKey As String) As Boolean
-        Dim strUrl As String = ConfigurationManager.AppSettings("LicenseServerUrl")
         Dim nvcRequest As New NameValueCollection
-        Dim bytAnswer() As Byte
-
-        If strUrl = "" Then Return False
+        Dim strAnswer As String
 
         nvcRequest.Add("product", strProduct)
         nvcRequest.Add("key", strKey)
 
-        Try
-            Using wcPost As New WebClient
-                bytAnswer = wcPost.UploadValues(strUrl, nvcRequest)
-            End Using
-            Return Text.Encoding.UTF8.GetString(bytAnswer).Trim() = strAccepted
-        Catch ex As WebException
-            Return False
-        End Try
+        strAnswer = PostToSetting("LicenseServerUrl", nvcRequest)
+        Return strAnswer IsNot Nothing AndAlso strAnswer.Trim() = strAccepted
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -23,15 +23,14 @@ Public Module WebStandIn
         Serve(tlListener, args(1), args(2))
     End Sub
 
-    ''' <summary>Starts answering on a background thread; returns the port.</summary>
-    Public Function Start(ByVal lngPort As Integer, ByVal strPagesFolder As String, ByVal strReportFile As String) As Integer
+    ''' <summary>Starts answering on a background thread.</summary>
+    Public Sub Start(ByVal lngPort As Integer, ByVal strPagesFolder As String, ByVal strReportFile As String)
         Dim tlListener As New TcpListener(IPAddress.Loopback, lngPort)
         tlListener.Start()
         Dim thServe As New Threading.Thread(Sub() Serve(tlListener, strPagesFolder, strReportFile))
         thServe.IsBackground = True
         thServe.Start()
-        Return CType(tlListener.LocalEndpoint, IPEndPoint).Port
-    End Function
+    End Sub
 
     Public Function PageFileName(ByVal strUrl As String) As String
         Dim uriPage As New Uri(strUrl)
@@ -56,13 +55,16 @@ Public Module WebStandIn
         Dim strLine As String
         Dim lngLength As Integer = 0
         Dim strHost As String = "localhost"
-        Dim strUrl As String
+        Dim strUrl, strPageFile As String
 
         Do
             strLine = ReadLine(nsClient)
             If strLine.StartsWith("Content-Length:", StringComparison.OrdinalIgnoreCase) Then lngLength = CInt(strLine.Substring(15).Trim())
             If strLine.StartsWith("Host:", StringComparison.OrdinalIgnoreCase) Then strHost = strLine.Substring(5).Trim()
-            If strLine.Equals("Expect: 100-continue", StringComparison.OrdinalIgnoreCase) Then Reply(nsClient, "100 Continue", Nothing)
+            If strLine.Equals("Expect: 100-continue", StringComparison.OrdinalIgnoreCase) Then
+                Dim bytContinue() As Byte = Encoding.ASCII.GetBytes("HTTP/1.1 100 Continue" & vbCrLf & vbCrLf)
+                nsClient.Write(bytContinue, 0, bytContinue.Length)
+            End If
         Loop Until strLine = ""
 
         Dim bytBody(lngLength - 1) As Byte
@@ -74,25 +76,21 @@ Public Module WebStandIn
         ' A proxy gets the whole URL; a direct request only the path.
         strUrl = strRequest(1)
         If strUrl.StartsWith("/") Then strUrl = "http://" & strHost & strUrl
+        strPageFile = Path.Combine(strPages, PageFileName(strUrl))
 
         If strRequest(0) = "POST" AndAlso strUrl.EndsWith("/license") Then
             Reply(nsClient, "403 Forbidden", Encoding.UTF8.GetBytes("REFUSED"))
         ElseIf strRequest(0) = "POST" AndAlso strUrl.EndsWith("/report") Then
             File.AppendAllText(strReports, Encoding.UTF8.GetString(bytBody) & vbLf)
             Reply(nsClient, "200 OK", Encoding.UTF8.GetBytes("OK"))
-        ElseIf File.Exists(Path.Combine(strPages, PageFileName(strUrl))) Then
-            Reply(nsClient, "200 OK", File.ReadAllBytes(Path.Combine(strPages, PageFileName(strUrl))))
+        ElseIf File.Exists(strPageFile) Then
+            Reply(nsClient, "200 OK", File.ReadAllBytes(strPageFile))
         Else
             Reply(nsClient, "404 Not Found", Encoding.UTF8.GetBytes("Not Found"))
         End If
     End Sub
 
     Private Sub Reply(ByVal nsClient As NetworkStream, ByVal strStatus As String, ByVal bytBody() As Byte)
-        If bytBody Is Nothing Then
-            bytBody = Encoding.ASCII.GetBytes("HTTP/1.1 " & strStatus & vbCrLf & vbCrLf)
-            nsClient.Write(bytBody, 0, bytBody.Length)
-            Exit Sub
-        End If
         Dim bytHead() As Byte = Encoding.ASCII.GetBytes("HTTP/1.1 " & strStatus & vbCrLf & "Content-Type: text/html" & vbCrLf & "Content-Length: " & bytBody.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
         nsClient.Write(bytHead, 0, bytHead.Length)
         nsClient.Write(bytBody, 0, bytBody.Length)
