@@ -56,6 +56,11 @@ Public Class ConverterTests
         Return strFiles
     End Function
 
+    ''' <summary>A button that a user can reach: wholly inside the client area of its page or form.</summary>
+    Private Shared Sub AssertOnItsPage(ByVal cmdButton As Button)
+        Assert.True(cmdButton.Parent.ClientRectangle.Contains(cmdButton.Bounds), cmdButton.Name & " at " & cmdButton.Bounds.ToString())
+    End Sub
+
     <Fact>
     Public Sub FirstStartShowsTheLicenceDialogThenTheForm()
         RunUi(Sub()
@@ -90,12 +95,7 @@ Public Class ConverterTests
         End Try
         SaveSetting(strProduct, "License", "FirstRun", Format(Now.AddDays(-31), "yyyy-MM-dd"))
         ui.ThenClick("Close").ThenClick("OK")
-        Try
-            f.Show()
-        Catch ex As NullReferenceException
-            ' Mono's form, closed in its own Load, then fails to set its menu (the program ends
-            ' there all the same).
-        End Try
+        Application.Run(f)
         AppDomain.CurrentDomain.SetData("Message", ui.Messages(0))
         AppDomain.CurrentDomain.SetData("Visible", f.Visible)
     End Sub
@@ -129,16 +129,19 @@ Public Class ConverterTests
         End Using
         f.TabControl1.SelectedTab = f.TabPage5
         ui.ThenDo(Sub(frm) PickFile(frm, strOverlay, "Open"))
+        AssertOnItsPage(f.cmdBrowse_FormOverlay)
         f.cmdBrowse_FormOverlay.PerformClick()
         Assert.Equal(strOverlay, f.txtFormOverlay.Text)
 
         ui.ThenDo(Sub(frm) PickFile(frm, strFile, "Open"))
+        AssertOnItsPage(f.cmdBrowse_Source)
         f.cmdBrowse_Source.PerformClick()
         Assert.Equal(strFile, f.txtSourceFile.Text)
 
         f.TabControl1.SelectedTab = f.TabPage3
         f.FolderBrowserDialog1.SelectedPath = strDir
         ui.ThenClick("OK")
+        AssertOnItsPage(f.cmdBrowseOutputFolder)
         f.cmdBrowseOutputFolder.PerformClick()
         Assert.Equal(strDir, f.txtOutputFolder.Text)
         f.Close()
@@ -156,6 +159,7 @@ Public Class ConverterTests
                       Next
                       UiDriver.ClickButton(frm, "OK")
                   End Sub)
+        AssertOnItsPage(f.cmdChangeFont)
         f.cmdChangeFont.PerformClick()
         Assert.Equal(20.0F, f.txtPreview.Font.Size)
 
@@ -171,6 +175,7 @@ Public Class ConverterTests
                       UiDriver.ClickButton(frm, "OK")
                   End Sub)
         f.TabControl1.SelectedTab = f.TabPage5
+        AssertOnItsPage(f.cmdBackColor)
         f.cmdBackColor.PerformClick()
         Assert.Equal(Color.Red.ToArgb(), f.picBackColor.BackColor.ToArgb())
         Assert.Equal(Color.Red.ToArgb(), f.txtPreview.BackColor.ToArgb())
@@ -184,7 +189,10 @@ Public Class ConverterTests
         Dim f As Form1 = StartForm()
         Dim strText As String = "a1" & vbCrLf & "a2" & vbCrLf & "END" & vbCrLf & "b1" & vbCrLf & "b2" & vbCrLf & "END" & vbCrLf & "c1" & vbCrLf
 
-        Assert.Equal(2, ProcessLines(f, "a1" & vbCrLf & Chr(12) & "b1" & vbCrLf & "b2" & vbCrLf).Length)
+        Dim strPages() As String = ProcessLines(f, "a1" & vbCrLf & Chr(12) & "b1" & vbCrLf & "b2" & vbCrLf)
+        Assert.Equal(2, strPages.Length)
+        ' Page 2 starts with the held line, drawn without its form feed.
+        Assert.Equal(File.ReadAllBytes(ProcessLines(f, "b1" & vbCrLf & "b2" & vbCrLf)(0)), File.ReadAllBytes(strPages(1)))
 
         f.optPageSeperation_AfterString.Checked = True
         Assert.True(f.txtSeperationString.Visible)

@@ -114,6 +114,8 @@ Public Class HelperTests
         Assert.Equal("/logo.html", strUrl)
         Assert.Equal("<img src='logo.gif' alt='Logo'> [IMG: alt='Logo'] [IMG: src='logo.gif']", strTag)
         Assert.Equal("", strTitle)
+        SplitUrl("<a href=http://z.net/r>R</a>", strTag, strUrl, strTitle)
+        Assert.Equal("http://z.net/r", strUrl)
 
         Dim strName As String = "", strValue As String = ""
         SplitMetaTag("<meta name=""description"" content=""Blue" & vbCrLf & "shoes" & vbTab & """", strName, strValue)
@@ -122,6 +124,13 @@ Public Class HelperTests
         SplitMetaTag("<meta name='keywords' content='shoes, boots'", strName, strValue)
         Assert.Equal("keywords", strName)
         Assert.Equal("shoes, boots", strValue)
+        ' Unquoted values at the end of the chunk (GetPageDescription passes it without ">").
+        SplitMetaTag("<meta name=description content=Shoes", strName, strValue)
+        Assert.Equal("Shoes", strValue)
+        SplitMetaTag("<meta content=Shoes name=description", strName, strValue)
+        Assert.Equal("description", strName)
+        SplitMetaTag("<meta http-equiv=""refresh"" content=""5""", strName, strValue)
+        Assert.Equal("refresh", strName)
     End Sub
 
     ' L6
@@ -210,6 +219,8 @@ Public Class HelperTests
     Public Sub PageCountAndCachedLinkCount()
         ServePage("http://www.google.com/search?hl=en&ie=UTF-8&nocalc=1&q=site:http://www.l13.example", "Results <b>1</b> - <b>10</b> of about <b>1,230</b> from site.")
         Assert.Equal(1230.0, GetGooglePageCount("http://www.l13.example/page.html"))
+        ServePage("http://www.google.com/search?hl=en&ie=UTF-8&nocalc=1&q=site:http://www.exact13.example", "Results <b>1</b> - <b>7</b> of <b>7</b> from site.")
+        Assert.Equal(7.0, GetGooglePageCount("http://www.exact13.example/"))
 
         Dim strCon As String = NewDatabase()
         Dim strSearch As String = strLinkSearchUrl & "http://www.l13.example&num=100"
@@ -230,6 +241,11 @@ Public Class HelperTests
         Dim dtParsed As Date = CDate(Scalar(strCon, "select lastparsed from urls where url='http://www.old13.example'"))
         Assert.True(Math.Abs((Now - dtParsed).TotalMinutes) < 1, "lastparsed " & dtParsed)
         Assert.Equal(1L, CLng(Scalar(strCon, "select count(*) from urls where url='http://www.old13.example'")))
+
+        ' An exact count, with no " of about ".
+        ServePage(strLinkSearchUrl & "http://www.exact13.example&num=100", "Results <b>1</b> - <b>7</b> of <b>7</b> linking to it.")
+        Assert.Equal(7L, GetLinkCount("http://www.exact13.example", strCon))
+        Assert.Equal(7L, CLng(Scalar(strCon, "select numlinks from urls where url='http://www.exact13.example'")))
     End Sub
 
     ' L14

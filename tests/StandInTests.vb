@@ -22,6 +22,9 @@ Public Class StandInTests
         AddToStopList("don't", strCon)
         Assert.True(IsInStopList("DON'T", strCon))
         Assert.False(IsInStopList("do", strCon))
+        ' A # inside a quoted value is no Jet date.
+        AddToStopList("#5/6#", strCon)
+        Assert.True(IsInStopList("#5/6#", strCon))
 
         Dim con As New ADODB.Connection
         con.Open(strCon)
@@ -49,8 +52,11 @@ Public Class StandInTests
                                 ui.ThenClick("Yes").ThenClick("OK")
                                 SplitMetaTag("<meta name=""description content=x", strName, strValue)
                                 Assert.Equal("Submission was successful.", ui.Messages(1))
+                                ui.ThenClick("Yes").ThenClick("OK")
+                                Assert.False(IsSearchEngineUrl("http://www.example.com", "Data Source=" & IO.Path.Combine(strWork, "empty.db")))
                             End Sub)
         Assert.Contains("SplitMetaTag", IO.File.ReadAllText(strReports))
+        Assert.Contains("IsSearchEngineUrl", IO.File.ReadAllText(strReports))
 
         ' With no report address set (a program whose .config has none) the report fails.
         Dim adsSetup As New AppDomainSetup With {.ApplicationBase = AppDomain.CurrentDomain.BaseDirectory, .ConfigurationFile = IO.Path.Combine(strWork, "none.config")}

@@ -494,7 +494,7 @@ L0:
 L0:
 
         If MsgBox("There was an error that occured. Is it okay to submit this to SEO Position Plus?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-            If DebugHelpers.SubmitError(Err.Number, Err.Description, "ComputeTime", "Line: " & Err.Erl) Then
+            If DebugHelpers.SubmitError(Err.Number, Err.Description, "IsSearchEngineUrl", "Line: " & Err.Erl) Then
                 MsgBox("Submission was successful.")
             Else
                 MsgBox("Submission failed.")
@@ -645,7 +645,8 @@ L0:
         UrlParser.ParseUrls(ParseDomain(strQuery), htmlPage, 1, True, False, False)
 
         ' The result count is read from text such as " of about <b>1,230</b>". The 100 characters
-        ' from the marker are cut at the first "</b>", and GetValue keeps only the digits: 1230.
+        ' from the marker are cut at the first "</b>" after its first character, and GetValue keeps
+        ' only the digits: 1230. For "</b> of <b>7</b>" that is the "</b>" after 7.
         ParsePos = InStr(htmlPage, " of about ")
 
         If ParsePos = 0 Then
@@ -690,7 +691,7 @@ L0:
         End If
 
         htmlPage = Mid(htmlPage, ParsePos, 100)
-        ParsePos = InStr(htmlPage, "</b>")
+        ParsePos = InStr(2, htmlPage, "</b>")
         htmlPage = Left(htmlPage, ParsePos)
 
         NewVal = GetValue(htmlPage)
@@ -1553,7 +1554,7 @@ L0:
         ' The name comes from name=, or from http-equiv when name= is absent.
         i = InStr(strInChunk, "name=", CompareMethod.Text)
 
-        If i = 0 Then i = InStr(strInChunk, "http-equiv", CompareMethod.Text)
+        If i = 0 Then i = InStr(strInChunk, "http-equiv", CompareMethod.Text) + 6
 
         strChar = Mid(strInChunk, i + 5, 1)
 
@@ -1570,7 +1571,7 @@ L0:
             If x > 0 Then
                 strMetaName = Mid(strInChunk, i + 5, x - (i + 5))
             Else
-                strMetaName = Mid(strInChunk, i + 5, strInChunk.Length - (i + 5))
+                strMetaName = Mid(strInChunk, i + 5, strInChunk.Length - (i + 4))
             End If
         End If
 
@@ -1589,7 +1590,7 @@ L0:
             If x > 0 Then
                 strMetaValue = Mid(strInChunk, i + 8, x - (i + 8))
             Else
-                strMetaValue = Mid(strInChunk, i + 8, strInChunk.Length - (i + 8))
+                strMetaValue = Mid(strInChunk, i + 8, strInChunk.Length - (i + 7))
             End If
         End If
 
@@ -1746,7 +1747,7 @@ L0:
         i = InStr(strUrlData, "href=", CompareMethod.Text)
 
         If i > 0 Then
-            strChar = Mid(strUrlData, i + 6, 1)
+            strChar = Mid(strUrlData, i + 5, 1)
             If strChar = "'" Then
                 j = InStr(i + 7, strUrlData, "'", CompareMethod.Text)
                 HrefData = Mid(strUrlData, i, j - i)
@@ -1761,7 +1762,7 @@ L0:
                 HrefData = Mid(strUrlData, i, j - i)
             End If
             If HrefData.Length > 6 Then
-                strUrl = HrefData.Remove(0, 6)
+                strUrl = HrefData.Remove(0, 5)
                 If strUrl.Length > 0 Then
                     If strUrl.Chars(0) = """" Or strUrl.Chars(0) = "'" Then
                         strUrl = strUrl.Remove(0, 1)
@@ -2086,7 +2087,7 @@ L0:
         End If
 
         htmlPage = Mid(htmlPage, ParsePos, 100)
-        ParsePos = InStr(htmlPage, "</b>")
+        ParsePos = InStr(2, htmlPage, "</b>")
         htmlPage = Left(htmlPage, ParsePos)
 
         Return GetValue(htmlPage)

@@ -207,7 +207,7 @@ Partial Class Form1
         Me.cmdBrowse_Source.Anchor = (System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right)
         Me.cmdBrowse_Source.Location = New System.Drawing.Point(436, 4)
         Me.cmdBrowse_Source.Name = "cmdBrowse_Source"
-        Me.cmdBrowse_Source.Size = New System.Drawing.Size(64, 20)
+        Me.cmdBrowse_Source.Size = New System.Drawing.Size(64, 22)
         Me.cmdBrowse_Source.TabIndex = 2
         Me.cmdBrowse_Source.Text = "Browse"
         '
@@ -342,7 +342,6 @@ Partial Class Form1
         '
         'cmdBackColor
         '
-        Me.cmdBackColor.Anchor = (System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right)
         Me.cmdBackColor.Location = New System.Drawing.Point(412, 44)
         Me.cmdBackColor.Name = "cmdBackColor"
         Me.cmdBackColor.Size = New System.Drawing.Size(60, 22)
@@ -393,17 +392,14 @@ Partial Class Form1
         '
         'cmdBrowse_FormOverlay
         '
-        Me.cmdBrowse_FormOverlay.Anchor = (System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right)
         Me.cmdBrowse_FormOverlay.Location = New System.Drawing.Point(412, 8)
         Me.cmdBrowse_FormOverlay.Name = "cmdBrowse_FormOverlay"
-        Me.cmdBrowse_FormOverlay.Size = New System.Drawing.Size(64, 20)
+        Me.cmdBrowse_FormOverlay.Size = New System.Drawing.Size(64, 22)
         Me.cmdBrowse_FormOverlay.TabIndex = 13
         Me.cmdBrowse_FormOverlay.Text = "Browse"
         '
         'txtFormOverlay
         '
-        Me.txtFormOverlay.Anchor = ((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
-                    Or System.Windows.Forms.AnchorStyles.Right)
         Me.txtFormOverlay.Location = New System.Drawing.Point(104, 8)
         Me.txtFormOverlay.Name = "txtFormOverlay"
         Me.txtFormOverlay.Size = New System.Drawing.Size(304, 20)
@@ -474,7 +470,6 @@ Partial Class Form1
         '
         'cmdChangeFont
         '
-        Me.cmdChangeFont.Anchor = (System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right)
         Me.cmdChangeFont.Location = New System.Drawing.Point(379, 6)
         Me.cmdChangeFont.Name = "cmdChangeFont"
         Me.cmdChangeFont.Size = New System.Drawing.Size(77, 22)
@@ -587,17 +582,14 @@ Partial Class Form1
         '
         'cmdBrowseOutputFolder
         '
-        Me.cmdBrowseOutputFolder.Anchor = (System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right)
         Me.cmdBrowseOutputFolder.Location = New System.Drawing.Point(412, 8)
         Me.cmdBrowseOutputFolder.Name = "cmdBrowseOutputFolder"
-        Me.cmdBrowseOutputFolder.Size = New System.Drawing.Size(64, 20)
+        Me.cmdBrowseOutputFolder.Size = New System.Drawing.Size(64, 22)
         Me.cmdBrowseOutputFolder.TabIndex = 5
         Me.cmdBrowseOutputFolder.Text = "Browse"
         '
         'txtOutputFolder
         '
-        Me.txtOutputFolder.Anchor = ((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
-                    Or System.Windows.Forms.AnchorStyles.Right)
         Me.txtOutputFolder.Location = New System.Drawing.Point(104, 8)
         Me.txtOutputFolder.Name = "txtOutputFolder"
         Me.txtOutputFolder.Size = New System.Drawing.Size(304, 20)

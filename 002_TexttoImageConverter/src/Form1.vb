@@ -307,7 +307,7 @@ Public Class Form1
                     bGoodToWrite = True
                     bPageDone = False
 
-                    strOldBuf = strBuf.Replace(Chr(12), "")
+                    strBuf = strBuf.Replace(Chr(12), "")
                 End If
             ElseIf optPageSeperation_AfterString.Checked = True Then
                 If InStr(strBuf, Me.txtSeperationString.Text, CompareMethod.Text) <> 0 Then
@@ -502,6 +502,7 @@ Public Class Form1
         If myLicensing.IsEvalLicense = True And myLicensing.EvalDaysRemaining <= 0 Then
             MsgBox("Your evaluation license has expired.  This application will now exit.")
 
+            Me.Menu = Nothing
             Me.Close()
             Me.Dispose()
             System.Windows.Forms.Application.Exit()

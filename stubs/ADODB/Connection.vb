@@ -42,14 +42,14 @@ Public Class Connection
     End Sub
 
     ' Jet writes dates as #literal#; SQLite takes them as text, here 'yyyy-MM-dd HH:mm:ss'.
-    ' A pair of # whose contents is no date is left as it is.
+    ' A pair of # whose contents is no date, or that stands inside a quoted value, is left as it is.
     Private Function ConvertJetDates(ByVal strSql As String) As String
-        Return Regex.Replace(strSql, "#([^#']+)#", AddressOf ConvertJetDate)
+        Return Regex.Replace(strSql, "'[^']*'|#([^#']+)#", AddressOf ConvertJetDate)
     End Function
 
     Private Function ConvertJetDate(ByVal m As Match) As String
         Dim dtValue As Date
-        If Date.TryParse(m.Groups(1).Value, dtValue) Then
+        If m.Groups(1).Success AndAlso Date.TryParse(m.Groups(1).Value, dtValue) Then
             Return "'" & Format(dtValue, "yyyy-MM-dd HH:mm:ss") & "'"
         End If
         Return m.Value
