@@ -42,18 +42,33 @@ Public Class ConverterTests
     End Sub
 
     ''' <summary>Writes the lines as the source file and runs Process; returns the page files.</summary>
-    Private Function ProcessLines(ByVal f As Form1, ByVal strLines As String) As String()
+    Private Function ProcessLines(ByVal f As Form1, ByVal strLines As String, Optional ByVal iDpi As Integer = 72) As String()
         Dim strOut As String = Path.Combine(strDir, "out" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(strOut)
         File.WriteAllText(Path.Combine(strDir, "source.txt"), strLines)
         f.txtSourceFile.Text = Path.Combine(strDir, "source.txt")
         f.txtOutputFolder.Text = strOut
-        f.txtDpi.Value = 72
+        f.txtDpi.Value = iDpi
         ui.ThenClick("OK")
         f.cmdProcess.PerformClick()
         Dim strFiles() As String = Directory.GetFiles(strOut)
         Array.Sort(strFiles)
         Return strFiles
+    End Function
+
+    ''' <summary>The rows of the page's top left corner, "#" where a row holds text, "." where it is blank.</summary>
+    Private Shared Function InkRows(ByVal bmpPage As Image) As String
+        Dim strRows As String = ""
+        Using bmp As New Bitmap(bmpPage)
+            For y As Integer = 0 To 119
+                Dim bInk As Boolean = False
+                For x As Integer = 0 To 119
+                    If bmp.GetPixel(x, y).R < 250 Then bInk = True
+                Next
+                strRows &= If(bInk, "#", ".")
+            Next
+        End Using
+        Return strRows
     End Function
 
     ''' <summary>A button that a user can reach: wholly inside the client area of its page or form.</summary>
@@ -138,6 +153,12 @@ Public Class ConverterTests
         f.cmdBrowse_Source.PerformClick()
         Assert.Equal(strFile, f.txtSourceFile.Text)
 
+        ' Cancel keeps the overlay, not the file the shared dialog picked last.
+        f.TabControl1.SelectedTab = f.TabPage5
+        ui.ThenClick("Cancel")
+        f.cmdBrowse_FormOverlay.PerformClick()
+        Assert.Equal(strOverlay, f.txtFormOverlay.Text)
+
         f.TabControl1.SelectedTab = f.TabPage3
         f.FolderBrowserDialog1.SelectedPath = strDir
         ui.ThenClick("OK")
@@ -220,13 +241,16 @@ Public Class ConverterTests
     Public Sub PreviewShowsTheFirstPage()
         RunUi(Sub()
         Dim f As Form1 = StartForm()
-        File.WriteAllText(Path.Combine(strDir, "source.txt"), "first" & vbCrLf & Chr(12) & "second" & vbCrLf)
+        File.WriteAllText(Path.Combine(strDir, "source.txt"), "W|g" & vbCrLf & "W|g" & vbCrLf & Chr(12) & "W|g" & vbCrLf)
         f.txtSourceFile.Text = Path.Combine(strDir, "source.txt")
         f.txtDpi.Value = 100
+        f.txtLineSpacing.Value = 3
         f.cmdPreview.PerformClick()
         Dim frm As frmPreview = Application.OpenForms.OfType(Of frmPreview)().Last()
         Assert.True(frm.Visible)
         Assert.Equal(New Size(1100, 850), frm.PictureBox1.Image.Size)
+        ' Two lines that do not overlap; the form-feed line opens the next page.
+        Assert.Matches("^\.*#+\.+#+\.*$", InkRows(frm.PictureBox1.Image))
         frm.Close()
         f.Close()
               End Sub)
@@ -269,6 +293,14 @@ Public Class ConverterTests
                 Next
             Next
             Assert.True(bFound)
+        End Using
+
+        ' At the default 200 DPI the lines step by their height in pixels and do not overlap.
+        f.txtLeftOffset.Value = 10
+        f.txtTopOffset.Value = 10
+        f.txtLineSpacing.Value = 3
+        Using bmpPage As New Bitmap(ProcessLines(f, "W|g" & vbCrLf & "W|g" & vbCrLf, 200)(0))
+            Assert.Matches("^\.*#+\.+#+\.*$", InkRows(bmpPage))
         End Using
         f.Close()
               End Sub)

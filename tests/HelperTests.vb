@@ -91,6 +91,7 @@ Public Class HelperTests
     Public Sub UrlsAndTagsAreParsed()
         Assert.Equal("http://www.example.com", ParseDomain("http://www.example.com/dir/page.html"))
         Assert.Equal("http://www.example.com", ParseDomain("http://www.example.com"))
+        Assert.Equal("https://www.example.com", ParseDomain("https://www.example.com/dir/page.html"))
 
         Assert.True(InDomain("http://WWW.example.com/a.html", "http://www.example.com/b/c.html"))
         Assert.False(InDomain("http://www.other.com/a.html", "http://www.example.com"))
@@ -276,6 +277,12 @@ Public Class HelperTests
         Assert.Equal("http://www.ext14b.example", strExternal(0))
         Assert.Equal("http://www.dir14b.example", strDirs(0))
         Assert.Equal(1, strExternal.Count(Function(s) s <> ""))
+
+        ' A results page without "Google Images" is parsed whole.
+        strUrl = "http://www.l14c.example"
+        ServePage("http://www.google.com/search?hl=en&lr=&num=100&safe=off&filter=0&q=link:" & strUrl & "&num=100&start=0", "<a href=""http://www.ext14c.example/"">Ext</a>")
+        WithoutPrompt(Sub() GetBacklinks(strUrl, strCon, strInternal, strExternal, strDirs))
+        Assert.Equal("http://www.ext14c.example", strExternal(0))
     End Sub
 
     ' L15
@@ -312,11 +319,12 @@ Public Class HelperTests
     <Fact>
     Public Sub OvertureSuggestionsBecomeKeywords()
         ServePage("http://inventory.overture.com/d/searchinventory/suggestion/?mkt=us&lang=en_US&term=blue%20shoes",
-                  "<a href=""/d/searchinventory/suggestion/?term=blue%20shoes&mkt=us&lang=en_US"">blue shoes</a>" &
+                  "<a href=""/help.html"">Help</a><a href=""/d/searchinventory/suggestion/?term=blue%20shoes&mkt=us&lang=en_US"">blue shoes</a>" &
                   "<a href=""http://inventory.overture.com/d/searchinventory/suggestion/?term=cheap%20blue%20shoes&MKT=us"">cheap</a>")
         Dim strKeywords() As String = Nothing
-        GetOvertureRelatedKeywords("blue shoes", strKeywords)
-        Assert.Equal({"blue shoes", "cheap blue shoes"}, strKeywords)
+        ' A link that is no suggestion leaves its slot unset.
+        WithoutPrompt(Sub() GetOvertureRelatedKeywords("blue shoes", strKeywords))
+        Assert.Equal({Nothing, "blue shoes", "cheap blue shoes"}, strKeywords)
         GetOvertureRelatedKeywords("no such keyword", strKeywords)
         Assert.Equal({""}, strKeywords)
     End Sub

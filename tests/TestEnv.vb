@@ -30,6 +30,11 @@ Friend Module TestEnv
         File.WriteAllText(Path.Combine(strPages, web.WebStandIn.PageFileName(strUrl)), strHtml)
     End Sub
 
+    ''' <summary>Runs a helper that must end without its error prompt, which would wait for an answer.</summary>
+    Friend Sub WithoutPrompt(ByVal aWork As Action)
+        Assert.True(Threading.Tasks.Task.Run(aWork).Wait(60000), "The helper stopped at its error prompt.")
+    End Sub
+
     ''' <summary>A new database made from the library's schema file; returns its connection string.</summary>
     Friend Function NewDatabase() As String
         Dim strDb As String = Path.Combine(strWork, Guid.NewGuid().ToString("N") & ".db")

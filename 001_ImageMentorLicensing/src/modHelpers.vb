@@ -15,9 +15,9 @@ Public Module modHelpers
                                     "GetVolumeInformationA" (ByVal lpRootPathName As _
                                     String, ByVal lpVolumeNameBuffer As String, ByVal _
                                     nVolumeNameSize As Integer, ByRef lpVolumeSerialNumber As _
-                                    Long, lpMaximumComponentLength As Long, _
-                                    lpFileSystemFlags As Long, ByVal lpFileSystemNameBuffer _
-                                    As String, ByVal nFileSystemNameSize As Long) As Long
+                                    UInteger, ByRef lpMaximumComponentLength As Integer, _
+                                    ByRef lpFileSystemFlags As Integer, ByVal lpFileSystemNameBuffer _
+                                    As String, ByVal nFileSystemNameSize As Integer) As Integer
 
     Public Function DriveSerialNumber(ByVal Drive As String) As Long
 
@@ -574,7 +574,12 @@ L0:
         Dim i As Integer
         Dim strDomain As String
 
-        i = InStr(8, strUrl, "/")
+        ' The host starts after "http://", or after "https://", one character longer.
+        If LCase(Left(strUrl, 8)) = "https://" Then
+            i = InStr(9, strUrl, "/")
+        Else
+            i = InStr(8, strUrl, "/")
+        End If
 
         If i = 0 Then
             strDomain = strUrl
@@ -653,7 +658,8 @@ L0:
             ' A page with no count is sorted by its wording: no matches gives 0, a single-page
             ' information view gives 1, a server error gives -1, and anything else gives 0.
             If InStr(htmlPage, "<br>No pages were found containing <b>", CompareMethod.Text) > 0 Then
-                Return 0
+                NewVal = 0
+                GoTo L0
             End If
 
 
@@ -1083,7 +1089,8 @@ L0:
 
             HRef = InStr(Page, "Google Images", CompareMethod.Text)
 
-            tHRef = InStr(HRef, Page, "action=/search", CompareMethod.Text)
+            ' Without that marker the whole page is parsed.
+            If HRef > 0 Then tHRef = InStr(HRef, Page, "action=/search", CompareMethod.Text)
 
             If HRef > 0 And tHRef > HRef Then Page = Mid(Page, HRef, tHRef - HRef)
 
@@ -1315,6 +1322,8 @@ L0:
             If PrDirectoryPath = "" Then
                 ret = 0
                 UrlParser = Nothing
+                DataCon.Close()
+                DataCon = Nothing
                 Return ret
             Else
                 PrDirectoryPath = ""
@@ -1488,11 +1497,13 @@ L1:
 
         Return RetVal
 
-' Errors here return silently with whatever RetVal held, without asking the user to submit a
-' report.
+' Errors here close the connection and return -1, the rank's "no value", without asking the user
+' to submit a report.
 L0:
 
-        Return RetVal
+        DataCon.Close()
+
+        Return -1
 
     End Function
 
@@ -1513,12 +1524,12 @@ L0:
             Exit Sub
         End If
 
-        ' One slot is made per parsed link, so a blank link leaves its slot unset.
+        ' One slot is made per parsed link, so a link with no "?term=" leaves its slot unset.
         ReDim NewKeywords(Up.KnownUrlCount - 1)
 
         For x = 0 To Up.KnownUrlCount - 1
             strPage = Up.KnownUrls(x)
-            If strPage <> "" Then
+            If InStr(strPage, "?term=", CompareMethod.Text) > 0 Then
                 ' Each suggestion link carries its keyword between "?term=" and "&MKT=". For
                 ' example, "...?term=blue%20shoes&mkt=us" yields "blue%20shoes". ReplaceHtmlCodes
                 ' then turns this into "blue shoes". The match is case-insensitive.

@@ -85,6 +85,7 @@ Public Class Form1
             ' The overlay is stretched to the full page and replaces the background fill. The
             ' background color applies only when no overlay is set.
             g.DrawImage(imgOver, 0, 0, nPageWidth, nPageHeight)
+            imgOver.Dispose()
         Else
             g.FillRectangle(bgBru, 0, 0, nPageWidth, nPageHeight)
         End If
@@ -112,13 +113,16 @@ Public Class Form1
         ' Preview renders only the first page. The loop stops at the first separator or at end of
         ' file.
         While bIsDone = False
-            strBuf = LineInput(f)
+            ' An empty file gives one empty line.
+            If EOF(f) = True Then strBuf = "" Else strBuf = LineInput(f)
             iLineCount += 1
             If Me.optPageSeperation_FF.Checked = True Then
                 If InStr(strBuf, Chr(12)) <> 0 Then
                     'Page seperator found, check to see if we already have things ready to go
                     bIsDone = True
-                    bGoodToWrite = True
+                    ' As in Process, the form-feed line opens the next page, so the preview ends
+                    ' above it.
+                    bGoodToWrite = False
                 End If
             ElseIf Me.optPageSeperation_AfterString.Checked = True Then
                 ' CompareMethod.Text makes the match case-insensitive. An empty separator string
@@ -155,14 +159,14 @@ Public Class Form1
                     'Then we need to look at this buffer line
                     'and write it to the page
                     g.DrawString(strOldBuf, txFont, txBru, pt)
-                    ' Each line moves down by the font's Size value plus the spacing. With the
-                    ' default 9.75 font and spacing 4, that is 13.75.
-                    pt.Y = pt.Y + (txFont.Size + Me.txtLineSpacing.Value)
+                    ' Each line moves down by the font's line height on this page, in pixels at
+                    ' its DPI, plus the spacing in pixels.
+                    pt.Y = pt.Y + (txFont.GetHeight(g) + Me.txtLineSpacing.Value)
                 End If
 
                 'We have a good line to write, so write the old line.
                 g.DrawString(strBuf, txFont, txBru, pt)
-                pt.Y = pt.Y + (txFont.Size + Me.txtLineSpacing.Value)
+                pt.Y = pt.Y + (txFont.GetHeight(g) + Me.txtLineSpacing.Value)
                 strOldBuf = ""
             Else
                 'We are have a page seperator seperator but not necessarilly the page break (text before)
@@ -188,8 +192,8 @@ Public Class Form1
         With Me.OpenFileDialog1
             .Title = "Source Text File"
             .Filter = "Text Files|*.txt;*.dat;*.cold;*.tx|All Files|*.*"
-            .ShowDialog()
-            If .FileName <> "" Then
+            ' On Cancel the dialog keeps the file name of its last use, so only OK takes it.
+            If .ShowDialog() = DialogResult.OK And .FileName <> "" Then
                 Me.txtSourceFile.Text = .FileName
             End If
         End With
@@ -255,6 +259,7 @@ Public Class Form1
             Dim imgOver As New Bitmap(Me.txtFormOverlay.Text)
 
             g.DrawImage(imgOver, 0, 0, nPageWidth, nPageHeight)
+            imgOver.Dispose()
         Else
             g.FillRectangle(bgBru, 0, 0, nPageWidth, nPageHeight)
         End If
@@ -290,7 +295,9 @@ Public Class Form1
 
             End Try
 
-            strBuf = LineInput(f)
+            ' At end of file the pass reads an empty line: for an empty file, or to draw a line held
+            ' back for the next page.
+            If EOF(f) = True Then strBuf = "" Else strBuf = LineInput(f)
             iLineCount += 1
 
             ' Every line is drawn unless a separator marks it as the start of the next page.
@@ -346,12 +353,12 @@ Public Class Form1
                     'Then we need to look at this buffer line
                     'and write it to the page
                     g.DrawString(strOldBuf, txFont, txBru, pt)
-                    pt.Y = pt.Y + (txFont.Size + Me.txtLineSpacing.Value)
+                    pt.Y = pt.Y + (txFont.GetHeight(g) + Me.txtLineSpacing.Value)
                 End If
 
                 'We have a good line to write, so write the old line.
                 g.DrawString(strBuf, txFont, txBru, pt)
-                pt.Y = pt.Y + (txFont.Size + Me.txtLineSpacing.Value)
+                pt.Y = pt.Y + (txFont.GetHeight(g) + Me.txtLineSpacing.Value)
                 strOldBuf = ""
             Else
                 'We are have a page seperator seperator but not necessarilly the page break (text before)
@@ -363,8 +370,9 @@ Public Class Form1
             '-- Check for EOF Breaks
             If EOF(f) = True Then
                 ' Reaching end of file forces a save, so the last page is written even without a
-                ' trailing separator.
-                bIsDone = True
+                ' trailing separator. A line held back for the next page takes one more pass,
+                ' which draws it on that page and saves it.
+                bIsDone = (strOldBuf = "")
                 bGoodToWrite = True
             End If
 
@@ -441,6 +449,7 @@ Public Class Form1
                     ' background here erases the page just saved before new lines are drawn on it.
                     Dim imgOver As New Bitmap(Me.txtFormOverlay.Text)
                     g.DrawImage(imgOver, 0, 0, nPageWidth, nPageHeight)
+                    imgOver.Dispose()
                 Else
                     g.FillRectangle(bgBru, 0, 0, nPageWidth, nPageHeight)
                 End If
@@ -469,6 +478,12 @@ Public Class Form1
 
 
         FileClose(f)
+
+        ' The page's bitmap, its graphics and the brushes are released once every page is saved.
+        g.Dispose()
+        b.Dispose()
+        bgBru.Dispose()
+        txBru.Dispose()
 
         MsgBox("Conversion is done")
 
@@ -522,8 +537,8 @@ Public Class Form1
     Private Sub cmdBrowseOutputFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdBrowseOutputFolder.Click
         With Me.FolderBrowserDialog1
             .Description = "Select output location"
-            .ShowDialog()
-            If .SelectedPath <> "" Then
+            ' On Cancel the dialog keeps the folder of its last use, so only OK takes it.
+            If .ShowDialog() = DialogResult.OK And .SelectedPath <> "" Then
                 Me.txtOutputFolder.Text = .SelectedPath
             End If
         End With
@@ -555,8 +570,8 @@ Public Class Form1
         With Me.OpenFileDialog1
             .Title = "Select Form Overlay"
             .Filter = "Image Files|*.GIF;*.PNG;*.BMP;*.TIF"
-            .ShowDialog()
-            If .FileName <> "" Then
+            ' On Cancel the dialog keeps the file name of its last use, so only OK takes it.
+            If .ShowDialog() = DialogResult.OK And .FileName <> "" Then
                 Me.txtFormOverlay.Text = .FileName
             End If
         End With
@@ -571,8 +586,8 @@ Public Class Form1
             .Title = "Save Definition As"
             .Filter = "Definition Files|*.imdef"
             .DefaultExt = "imdef"
-            .ShowDialog()
-            If .FileName <> "" Then
+            ' On Cancel the dialog keeps the file name of its last use, so only OK takes it.
+            If .ShowDialog() = DialogResult.OK And .FileName <> "" Then
                 'Save definition
                 SaveDefinition(.FileName)
 
@@ -775,8 +790,8 @@ Public Class Form1
         With Me.OpenFileDialog1
             .Title = "Load Definition"
             .Filter = "Definition Files|*.imdef"
-            .ShowDialog()
-            If .FileName <> "" Then
+            ' On Cancel the dialog keeps the file name of its last use, so only OK takes it.
+            If .ShowDialog() = DialogResult.OK And .FileName <> "" Then
                 'Load definition
                 LoadDefinition(.FileName)
 
