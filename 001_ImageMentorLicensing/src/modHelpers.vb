@@ -1,7 +1,4 @@
-Imports System.Diagnostics.Debug
 Imports ADODB
-Imports System.Text.RegularExpressions
-Imports System.IO
 
 
 ''' <summary>
@@ -38,8 +35,8 @@ Public Module modHelpers
 
         ' The API writes into these strings, so they must be allocated to the size passed (255)
         ' beforehand.
-        NameBuffer = New String(CType(Chr(0), Char), 255)
-        SysNameBuffer = New String(CType(Chr(0), Char), 255)
+        NameBuffer = New String(vbNullChar, 255)
+        SysNameBuffer = New String(vbNullChar, 255)
 
         Res = GetVolumeInformation(DriveID, NameBuffer, 255, _
                                                         sn, 0&, 0&, SysNameBuffer, 255&)
@@ -206,18 +203,18 @@ L0:
         While Done = False
             ' The string is cut at the first null character. This suits fixed buffers filled by
             ' Windows API calls. A string with no null is returned whole.
-            If Asc(CType(InData.Chars(x), Char)) = 0 Then
+            If Asc(InData.Chars(x)) = 0 Then
                 Done = True
             Else
                 x = x + 1
-                If CType(x, Integer) = InData.Length Then Done = True
+                If x = InData.Length Then Done = True
             End If
         End While
 
         If TrimSpaces Then
-            Return Trim(Left(InData, CType(x, Integer)))
+            Return Trim(Left(InData, x))
         Else
-            Return Left(InData, CType(x, Integer))
+            Return Left(InData, x)
         End If
 
     End Function
@@ -320,7 +317,7 @@ L0:
                         ch = Nothing
                 End Select
 
-                If CType(ch, String) <> "" And Asc(ch) <> 0 Then
+                If ch <> "" And Asc(ch) <> 0 Then
                     ParsedKeyword += ch
                 End If
             Next
@@ -355,9 +352,9 @@ L0:
             ch = inHtml.Chars(x)
             ' A nesting counter is used, so text shows only outside all "<...>" pairs. A ">" with
             ' no open "<" is kept as text.
-            If CType(ch, String) = "<" Then
+            If ch = "<" Then
                 InType = InType + 1
-            ElseIf CType(ch, String) = ">" And InType > 0 Then
+            ElseIf ch = ">" And InType > 0 Then
                 InType = InType - 1
             Else
                 If InType <= 0 Then
@@ -1607,7 +1604,7 @@ L0:
 
         ' Line breaks in the value become spaces and tabs are dropped.
         strMetaValue = Replace(strMetaValue, vbCrLf, " ", 1, -1, CompareMethod.Binary)
-        strMetaValue = Replace(strMetaValue, Chr(9), "", 1, -1, CompareMethod.Binary)
+        strMetaValue = Replace(strMetaValue, vbTab, "", 1, -1, CompareMethod.Binary)
 
         Exit Sub
 
@@ -1858,7 +1855,7 @@ L0:
 
 L0:
         If MsgBox("There was an error that occured. Is it okay to submit this to SEO Position Plus?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-            If DebugHelpers.SubmitError(Err.Number, Err.Description, "SplitURL", "URL: " & strUrlData & vbNewLine & "Line: " & CType((Err.Erl), Long)) Then
+            If DebugHelpers.SubmitError(Err.Number, Err.Description, "SplitURL", "URL: " & strUrlData & vbNewLine & "Line: " & Err.Erl) Then
                 MsgBox("Submission was successful.")
             Else
                 MsgBox("Submission failed.")
@@ -1948,7 +1945,7 @@ L0:
 L0:
 
         If MsgBox("There was an error that occured. Is it okay to submit this to SEO Position Plus?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-            If DebugHelpers.SubmitError(Err.Number, Err.Description, "RemoveExcessiveHrefCodes", "URL: " & strUrl & vbNewLine & "Line: " & CType((Err.Erl), Long)) Then
+            If DebugHelpers.SubmitError(Err.Number, Err.Description, "RemoveExcessiveHrefCodes", "URL: " & strUrl & vbNewLine & "Line: " & Err.Erl) Then
                 MsgBox("Submission was successful.")
             Else
                 MsgBox("Submission failed.")
@@ -2014,8 +2011,8 @@ L0:
                 ch = Mid(strPage, InStr(strPage, strLinkUrl, CompareMethod.Text) + strLinkUrl.Length, 1)
                 If ch = "'" Then
                     strPage = "<a href='" & strPage & "</a>"
-                ElseIf ch = "" & Chr(34) & "" Then
-                    strPage = "<a href=" & Chr(34) & strPage & "</a>"
+                ElseIf ch = """" Then
+                    strPage = "<a href=""" & strPage & "</a>"
                 Else
                     strPage = "<a href=" & strPage & "</a>"
                 End If
@@ -2036,7 +2033,7 @@ L0:
 
 L0:
         If MsgBox("There was an error that occured. Is it okay to submit this to SEO Position Plus?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-            If DebugHelpers.SubmitError(Err.Number, Err.Description, "GetLinkData", "URL: " & strSourceUrl & vbNewLine & "Line: " & CType((Err.Erl), Long)) Then
+            If DebugHelpers.SubmitError(Err.Number, Err.Description, "GetLinkData", "URL: " & strSourceUrl & vbNewLine & "Line: " & Err.Erl) Then
                 MsgBox("Submission was successful.")
             Else
                 MsgBox("Submission failed.")
@@ -2106,7 +2103,7 @@ L0:
 L0:
 
         If MsgBox("There was an error that occured. Is it okay to submit this to SEO Position Plus?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-            If DebugHelpers.SubmitError(Err.Number, Err.Description, "GetGooglePageCount", "URL: " & strUrl & vbNewLine & "Line: " & CType((Err.Erl), Long)) Then
+            If DebugHelpers.SubmitError(Err.Number, Err.Description, "GetGooglePageCount", "URL: " & strUrl & vbNewLine & "Line: " & Err.Erl) Then
                 MsgBox("Submission was successful.")
             Else
                 MsgBox("Submission failed.")
@@ -2140,12 +2137,12 @@ L0:
 
         For x = 0 To StringValue.Length - 1
             ch = StringValue.Chars(x)
-            If CType(ch, String) = " " And LastCharWasSpace = True Then
+            If ch = " " And LastCharWasSpace = True Then
                 ' Do nothing with it.
 
             Else
 
-                If CType(ch, String) = " " Then
+                If ch = " " Then
                     LastCharWasSpace = True
                     strRetVal = strRetVal & ch
                 Else

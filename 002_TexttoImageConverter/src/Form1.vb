@@ -117,7 +117,7 @@ Public Class Form1
             If EOF(f) = True Then strBuf = "" Else strBuf = LineInput(f)
             iLineCount += 1
             If Me.optPageSeperation_FF.Checked = True Then
-                If InStr(strBuf, Chr(12)) <> 0 Then
+                If InStr(strBuf, vbFormFeed) <> 0 Then
                     'Page seperator found, check to see if we already have things ready to go
                     bIsDone = True
                     ' As in Process, the form-feed line opens the next page, so the preview ends
@@ -309,12 +309,12 @@ Public Class Form1
             If optPageSeperation_FF.Checked = True Then
                 ' A line containing a form feed is held back rather than drawn. The current page
                 ' is saved without it, and it is drawn first on the next page.
-                If InStr(strBuf, Chr(12)) <> 0 Then
+                If InStr(strBuf, vbFormFeed) <> 0 Then
                     'Page seperator found, check to see if we already have things ready to go
                     bGoodToWrite = True
                     bPageDone = False
 
-                    strBuf = strBuf.Replace(Chr(12), "")
+                    strBuf = strBuf.Replace(vbFormFeed, "")
                 End If
             ElseIf optPageSeperation_AfterString.Checked = True Then
                 If InStr(strBuf, Me.txtSeperationString.Text, CompareMethod.Text) <> 0 Then
@@ -421,7 +421,7 @@ Public Class Form1
                         iciInfo = GetEncoderInfo("image/tiff")
                         strExt = ".TIF"
 
-                        b.Save(CType(strFilename + strExt, String), ImageFormat.Tiff)
+                        b.Save(strFilename + strExt, ImageFormat.Tiff)
 
                     Case "BMP"
                         b.Save(strFilename & ".BMP", ImageFormat.Bmp)
