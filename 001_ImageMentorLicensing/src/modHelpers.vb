@@ -47,7 +47,7 @@ Public Module modHelpers
 
     Public Function ComputeTime(ByVal NumSeconds As Single) As String
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim NumDays As Integer
         Dim NumHours, NumMinutes, NumLeftOverSeconds As Single
@@ -111,7 +111,7 @@ Public Module modHelpers
         Return TimeString
 
 ' After an error the prompt is shown and the function returns Nothing.
-L0:
+ErrorHandler:
 
         If MsgBox("There was an error that occured. Is it okay to submit this to SEO Position Plus?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             If DebugHelpers.SubmitError(Err.Number, Err.Description, "ComputeTime", "Line: " & Err.Erl) Then
@@ -239,14 +239,14 @@ L0:
 
     Public Function FileExists(ByVal strFileName As String) As Boolean
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         ' Only a file with non-zero length counts; a missing path raises an error and returns
         ' False.
         If FileLen(strFileName) > 0 Then Return True
         Exit Function
 
-L0:
+ErrorHandler:
 
         Return False
 
@@ -407,7 +407,7 @@ L0:
 
     Public Function GetUrlID(ByVal strUrl As String, ByVal ConString As String) As Long
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim DataCon As Connection
         Dim UrlRS As Recordset
@@ -436,7 +436,7 @@ L0:
 
         Return RetVal
 
-L0:
+ErrorHandler:
 
         If MsgBox("There was an error that occured. Is it okay to submit this to SEO Position Plus?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             If DebugHelpers.SubmitError(Err.Number, Err.Description, "GetUrlID", "URL: " & strUrl) Then
@@ -452,7 +452,7 @@ L0:
 
     Public Function IsSearchEngineUrl(ByVal strUrl As String, ByVal ConString As String) As Boolean
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim DataCon As Connection
         Dim UrlRS As Recordset
@@ -488,7 +488,7 @@ L0:
 
         Return RetVal
 
-L0:
+ErrorHandler:
 
         If MsgBox("There was an error that occured. Is it okay to submit this to SEO Position Plus?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             If DebugHelpers.SubmitError(Err.Number, Err.Description, "IsSearchEngineUrl", "Line: " & Err.Erl) Then
@@ -590,7 +590,7 @@ L0:
 
     Public Function GetLinkCount(ByVal strUrl As String, ByVal ConString As String) As Long
 
-        On Error GoTo L1
+        On Error GoTo ErrorHandler
 
         Dim htmlPage As String
         Dim ParsePos, NewVal As Long
@@ -656,7 +656,7 @@ L0:
             ' information view gives 1, a server error gives -1, and anything else gives 0.
             If InStr(htmlPage, "<br>No pages were found containing <b>", CompareMethod.Text) > 0 Then
                 NewVal = 0
-                GoTo L0
+                GoTo SaveCount
             End If
 
 
@@ -667,21 +667,21 @@ L0:
                 ParsePos = InStr(htmlPage, "</b> - did not match any documents.  <br>", CompareMethod.Text)
                 If ParsePos > 0 Then
                     NewVal = 0
-                    GoTo L0
+                    GoTo SaveCount
                 End If
 
                 If InStr(htmlPage, "Showing web page information for <b>", CompareMethod.Text) > 0 Then
                     NewVal = 1
-                    GoTo L0
+                    GoTo SaveCount
                 End If
 
                 If InStr(htmlPage, "<H1>Server Error</H1>", CompareMethod.Text) > 0 Then
                     NewVal = -1
-                    GoTo L0
+                    GoTo SaveCount
                 End If
 
                 NewVal = 0
-                GoTo L0
+                GoTo SaveCount
 
             End If
 
@@ -701,7 +701,7 @@ L0:
 
 ' Every computed value, including 0 and -1, is written back. A known row is updated with a new
 ' LastParsed; an unknown URL gets a new urls row.
-L0:
+SaveCount:
 
         If UrlId > -1 Then
             DataCon.Execute("update urls set NumLinks=" & NewVal & ", LastParsed=#" & Format(Now, "") & "# where urlid=" & UrlId)
@@ -714,7 +714,7 @@ L0:
 
         Return NewVal
 
-L1:
+ErrorHandler:
 
         If MsgBox("There was an error that occured. Is it okay to submit this to SEO Position Plus?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             If DebugHelpers.SubmitError(Err.Number, Err.Description, "GetLinkCount", "URL: " & strUrl) Then
@@ -730,7 +730,7 @@ L1:
 
     Public Function GetAlexaRank(ByVal strUrl As String) As Long
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim AlexaUrl, Page, CorePageData As String
         Dim Up As New clsUrlParser
@@ -765,7 +765,7 @@ L1:
 
         Return GetValue(Page)
 
-L0:
+ErrorHandler:
         If MsgBox("There was an error that occured. Is it okay to submit this to SEO Position Plus?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             If DebugHelpers.SubmitError(Err.Number, Err.Description, "GetAlexaRank", "URL: " & strUrl) Then
                 MsgBox("Submission was successful.")
@@ -793,7 +793,7 @@ L0:
 
     Public Sub GetRankingDetails(ByVal strUrl As String, ByVal strDBaseConString As String, ByRef NumInternalLinks As Long, ByRef NumExternalLinks As Long, ByRef NumDirectories As Long)
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim strNewUrl As String
         Dim DataCon As Connection
@@ -985,7 +985,7 @@ L0:
 
         Exit Sub
 
-L0:
+ErrorHandler:
 
         If MsgBox("There was an error that occured. Is it okay to submit this to SEO Position Plus?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             If DebugHelpers.SubmitError(Err.Number, Err.Description, "GetRankingDetails", "URL: " & strUrl) Then
@@ -1003,7 +1003,7 @@ L0:
     ''' </summary>
     Public Sub GetBacklinks(ByVal strUrl As String, ByVal strDBaseConString As String, ByRef strInternalLinks() As String, ByRef strExternalLinks() As String, ByRef strDirectories() As String)
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
 
         If InStr(strUrl, "google.com", CompareMethod.Text) > 0 Then
@@ -1197,7 +1197,7 @@ L0:
 
         Exit Sub
 
-L0:
+ErrorHandler:
         If MsgBox("There was an error that occured. Is it okay to submit this to SEO Position Plus?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             If DebugHelpers.SubmitError(Err.Number, Err.Description, "GetBackLinks", "URL: " & strUrl) Then
                 MsgBox("Submission was successful.")
@@ -1210,7 +1210,7 @@ L0:
 
     Public Function GetGooglePr_Domain(ByVal strUrl As String, ByVal strDBaseConString As String) As Short
 
-        On Error GoTo L1
+        On Error GoTo ErrorHandler
 
         If InStr(strUrl, "google.com", CompareMethod.Text) > 0 Then
             Return -1
@@ -1395,7 +1395,7 @@ L0:
 
         Return ret
 
-L1:
+ErrorHandler:
         If MsgBox("There was an error that occured. Is it okay to submit this to SEO Position Plus?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             If DebugHelpers.SubmitError(Err.Number, Err.Description, "GetGooglePR_Domain", "URL: " & strUrl) Then
                 MsgBox("Submission was successful.")
@@ -1410,7 +1410,7 @@ L1:
 
     Public Function GetGooglePR(ByVal strUrl As String, ByVal strDBaseConString As String) As Integer
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim DataCon As Connection
         Dim UrlRS As Recordset
@@ -1496,7 +1496,7 @@ L1:
 
 ' Errors here close the connection and return -1, the rank's "no value", without asking the user
 ' to submit a report.
-L0:
+ErrorHandler:
 
         DataCon.Close()
 
@@ -1506,7 +1506,7 @@ L0:
 
     Public Sub GetOvertureRelatedKeywords(ByVal strKeyword As String, ByRef NewKeywords() As String)
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim Up As New clsUrlParser
         Dim strPage As String = Up.GetPageHTML("http://inventory.overture.com/d/searchinventory/suggestion/?mkt=us&lang=en_US&term=" & Replace(strKeyword, " ", "%20"))
@@ -1541,7 +1541,7 @@ L0:
 
         Exit Sub
 
-L0:
+ErrorHandler:
         If MsgBox("There was an error that occured. Is it okay to submit this to SEO Position Plus?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             If DebugHelpers.SubmitError(Err.Number, Err.Description, "GetOvertureRelatedKeywords", "Keyword: " & strKeyword) Then
                 MsgBox("Submission was successful.")
@@ -1554,7 +1554,7 @@ L0:
 
     Public Sub SplitMetaTag(ByVal strInChunk As String, ByRef strMetaName As String, ByRef strMetaValue As String)
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim i, x As Integer
         Dim strChar As String
@@ -1608,7 +1608,7 @@ L0:
 
         Exit Sub
 
-L0:
+ErrorHandler:
 
         If MsgBox("There was an error that occured. Is it okay to submit this to SEO Position Plus?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             If DebugHelpers.SubmitError(Err.Number, Err.Description, "SplitMetaTag", "Tag: " & strInChunk) Then
@@ -1695,7 +1695,7 @@ L0:
 
     Public Sub SplitUrl(ByVal strUrlData As String, ByRef strUrlTag As String, ByRef strUrl As String, ByRef strTitleTag As String)
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Application.DoEvents()
 
@@ -1853,7 +1853,7 @@ L0:
 
         Exit Sub
 
-L0:
+ErrorHandler:
         If MsgBox("There was an error that occured. Is it okay to submit this to SEO Position Plus?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             If DebugHelpers.SubmitError(Err.Number, Err.Description, "SplitURL", "URL: " & strUrlData & vbNewLine & "Line: " & Err.Erl) Then
                 MsgBox("Submission was successful.")
@@ -1866,7 +1866,7 @@ L0:
 
     Public Sub RemoveExcessiveHrefCodes(ByRef strUrl As String)
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim i, HrefData As Integer
 
@@ -1942,7 +1942,7 @@ L0:
 
         Exit Sub
 
-L0:
+ErrorHandler:
 
         If MsgBox("There was an error that occured. Is it okay to submit this to SEO Position Plus?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             If DebugHelpers.SubmitError(Err.Number, Err.Description, "RemoveExcessiveHrefCodes", "URL: " & strUrl & vbNewLine & "Line: " & Err.Erl) Then
@@ -1980,7 +1980,7 @@ L0:
 
     Public Sub GetLinkData(ByVal strLinkUrl As String, ByVal strSourceUrl As String, ByRef strAnchorText As String, ByRef strAnchorTitle As String)
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim Up As New clsUrlParser
         Dim strPage As String = Up.GetPageHTML(strSourceUrl)
@@ -2031,7 +2031,7 @@ L0:
 
         Exit Sub
 
-L0:
+ErrorHandler:
         If MsgBox("There was an error that occured. Is it okay to submit this to SEO Position Plus?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             If DebugHelpers.SubmitError(Err.Number, Err.Description, "GetLinkData", "URL: " & strSourceUrl & vbNewLine & "Line: " & Err.Erl) Then
                 MsgBox("Submission was successful.")
@@ -2044,7 +2044,7 @@ L0:
 
     Public Function GetGooglePageCount(ByVal strUrl As String) As Double
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim ParsePos As Long
 
@@ -2100,7 +2100,7 @@ L0:
 
         Return GetValue(htmlPage)
 
-L0:
+ErrorHandler:
 
         If MsgBox("There was an error that occured. Is it okay to submit this to SEO Position Plus?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             If DebugHelpers.SubmitError(Err.Number, Err.Description, "GetGooglePageCount", "URL: " & strUrl & vbNewLine & "Line: " & Err.Erl) Then
