@@ -171,7 +171,6 @@ ErrorHandler:
 
     Public Function GetValue(ByVal InString As String, Optional ByVal UseSymbols As Boolean = False) As Double
 
-        Dim RetVal As Double
         Dim i, V As Integer
         Dim TempVal As String
 
@@ -187,9 +186,7 @@ ErrorHandler:
             End If
         Next
 
-        RetVal = Val(TempVal)
-
-        Return RetVal
+        Return Val(TempVal)
 
     End Function
 
@@ -598,7 +595,7 @@ ErrorHandler:
         Dim DataCon As New Connection
         Dim UrlRS As Recordset
         Dim UrlId As Long
-        Dim DateDiff As Integer = 0
+        Dim DateCompare As Integer = 0
         Dim LastParsed As DateTime
         Dim strQuery As String
 
@@ -622,11 +619,11 @@ ErrorHandler:
             LastParsed = UrlRS.Fields("LastParsed").Value
             ' CompareTo returns 1 only when LastParsed plus five days is still in the future, so a
             ' cached count is reused for at most five days.
-            DateDiff = LastParsed.AddDays(5).CompareTo(Now())
+            DateCompare = LastParsed.AddDays(5).CompareTo(Now())
 
             ' A stored count of -1 (the server error result below) never passes this check, so
             ' that URL is fetched again on the next call.
-            If DateDiff = 1 And UrlRS.Fields("NumLinks").Value > -1 Then
+            If DateCompare = 1 And UrlRS.Fields("NumLinks").Value > -1 Then
                 NewVal = UrlRS.Fields("NumLinks").Value
                 UrlRS.Close()
                 DataCon.Close()
@@ -798,7 +795,7 @@ ErrorHandler:
         Dim strNewUrl As String
         Dim DataCon As Connection
         Dim UrlRS As Recordset
-        Dim UrlCount, CorePageData As Long
+        Dim ResultStart As Long
         Dim HRef, tHRef As Integer
         Dim Complete As Boolean
         Dim Page As String
@@ -816,8 +813,7 @@ ErrorHandler:
 
         DataCon = New Connection
 
-        UrlCount = 0
-        CorePageData = 0
+        ResultStart = 0
         HRef = 0
         tHRef = 0
         Complete = False
@@ -878,7 +874,7 @@ ErrorHandler:
         While Complete = False
 
             'if the site is not known before in the database, run a search on it.
-            strNewUrl = "http://www.google.com/search?hl=en&q=link:" & strUrl & "&num=100&start=" & CorePageData
+            strNewUrl = "http://www.google.com/search?hl=en&q=link:" & strUrl & "&num=100&start=" & ResultStart
             Page = UrlParser.GetPageHTML(strNewUrl)
 
             ' Only the results block is parsed. It starts at "Google Images", or at "
@@ -935,13 +931,13 @@ ErrorHandler:
 
             Next
 
-            If CorePageData = 900 Then 'got 1k result enough to deduce PR
+            If ResultStart = 900 Then 'got 1k result enough to deduce PR
                 Complete = True
             ElseIf InStr(Page, "img src=/nav_next.gif", CompareMethod.Text) = 0 Then 'no next page
                 Complete = True
             Else 'run search on next page
-                CorePageData = CorePageData + 100
-                strNewUrl = "http://www.google.com/search?hl=en&q=link:" & strUrl & "&num=100&hl=en&lr=&safe=off&sa=N&start=" & CorePageData
+                ResultStart = ResultStart + 100
+                strNewUrl = "http://www.google.com/search?hl=en&q=link:" & strUrl & "&num=100&hl=en&lr=&safe=off&sa=N&start=" & ResultStart
 
                 Page = UrlParser.GetPageHTML(strNewUrl) 'go to next page
 
@@ -1016,21 +1012,19 @@ ErrorHandler:
         Dim strNewUrl As String
         Dim DataCon As Connection
         Dim UrlRS As Recordset
-        Dim CorePageData, TotalLinks As Long
+        Dim ResultStart, TotalLinks As Long
         Dim HRef As Short
         Dim tHRef As Long
         Dim Complete As Boolean
         Dim Page As String
-        Dim UrlCount, UrlId As Long
-        Dim lng As Integer
+        Dim UrlId As Long
         Dim lngInternalLinks, lngDirLinks, lngExternalLinks As Integer
         Dim UrlParser As New clsUrlParser
         Dim strLink As String
 
         DataCon = New Connection
 
-        UrlCount = 0
-        CorePageData = 0
+        ResultStart = 0
         HRef = 0
         tHRef = 0
         Complete = False
@@ -1063,7 +1057,7 @@ ErrorHandler:
         While Complete = False
 
             'if the site is not known before in the database, run a search on it.
-            strNewUrl = "http://www.google.com/search?hl=en&lr=&num=100&safe=off&filter=0&q=link:" & strUrl & "&num=100&start=" & CorePageData
+            strNewUrl = "http://www.google.com/search?hl=en&lr=&num=100&safe=off&filter=0&q=link:" & strUrl & "&num=100&start=" & ResultStart
 
             Page = UrlParser.GetPageHTML(strNewUrl)
 
@@ -1142,16 +1136,16 @@ ErrorHandler:
                 End If
             Next
 
-            ' CorePageData is the start offset of a 100-result page. Stopping at offset 900 caps
+            ' ResultStart is the start offset of a 100-result page. Stopping at offset 900 caps
             ' the scan at ten pages, or 1,000 results.
-            If CorePageData = 900 Then 'got 1k result enough to deduce PR
+            If ResultStart = 900 Then 'got 1k result enough to deduce PR
                 Complete = True
             ElseIf InStr(Page, "img src=/nav_next.gif", CompareMethod.Text) = 0 Then 'no next page
                 Complete = True
             Else 'run search on next page
 
-                CorePageData = CorePageData + 100
-                strNewUrl = "http://www.google.com/search?hl=en&q=link:" & strUrl & "&num=100&hl=en&lr=&safe=off&sa=N&start=" & CorePageData
+                ResultStart = ResultStart + 100
+                strNewUrl = "http://www.google.com/search?hl=en&q=link:" & strUrl & "&num=100&hl=en&lr=&safe=off&sa=N&start=" & ResultStart
 
                 Page = UrlParser.GetPageHTML(strNewUrl) 'go to next page
 
@@ -1349,29 +1343,29 @@ ErrorHandler:
 
         ' The score is the filled share of the bar scaled to 0–10. For example, pos 32 and neg 8
         ' give 32 / 40 * 10 = 8.0, which becomes PR 8.
-        Dim Fresh As Double = ((PosWidth) / (PosWidth + NegWidth)) * 10
+        Dim Score As Double = PosWidth / (PosWidth + NegWidth) * 10
 
         ' Each band is closed at both ends and the earlier branch wins, so an exact .5 rounds
         ' down: 0.5 gives 0 and 1.5 gives 1.
-        If Fresh >= 0 AndAlso Fresh <= 0.5 Then
+        If Score >= 0 AndAlso Score <= 0.5 Then
             ret = 0
-        ElseIf Fresh >= 0.5 AndAlso Fresh <= 1.5 Then
+        ElseIf Score >= 0.5 AndAlso Score <= 1.5 Then
             ret = 1
-        ElseIf Fresh >= 1.5 AndAlso Fresh <= 2.5 Then
+        ElseIf Score >= 1.5 AndAlso Score <= 2.5 Then
             ret = 2
-        ElseIf Fresh >= 2.5 AndAlso Fresh <= 3.5 Then
+        ElseIf Score >= 2.5 AndAlso Score <= 3.5 Then
             ret = 3
-        ElseIf Fresh >= 3.5 AndAlso Fresh <= 4.5 Then
+        ElseIf Score >= 3.5 AndAlso Score <= 4.5 Then
             ret = 4
-        ElseIf Fresh >= 4.5 AndAlso Fresh <= 5.5 Then
+        ElseIf Score >= 4.5 AndAlso Score <= 5.5 Then
             ret = 5
-        ElseIf Fresh >= 5.5 AndAlso Fresh <= 6.5 Then
+        ElseIf Score >= 5.5 AndAlso Score <= 6.5 Then
             ret = 6
-        ElseIf Fresh >= 6.5 AndAlso Fresh <= 7.5 Then
+        ElseIf Score >= 6.5 AndAlso Score <= 7.5 Then
             ret = 7
-        ElseIf Fresh >= 7.5 AndAlso Fresh <= 8.5 Then
+        ElseIf Score >= 7.5 AndAlso Score <= 8.5 Then
             ret = 8
-        ElseIf Fresh >= 8.5 AndAlso Fresh <= 9.5 Then
+        ElseIf Score >= 8.5 AndAlso Score <= 9.5 Then
             ret = 9
         Else
             ret = 10
@@ -1664,8 +1658,8 @@ ErrorHandler:
                               Optional ByVal Compare As CompareMethod = _
                               CompareMethod.Binary) As Long
 
-        Dim Ret1 As Integer
-        Dim Ret2 As Integer
+        Dim NextPos As Integer
+        Dim LastPos As Integer
 
         ' Returns -1 when the string is under two characters or shorter than the item, and 0 when
         ' the item is absent. Otherwise it returns the 1-based position of the last match. For
@@ -1675,21 +1669,21 @@ ErrorHandler:
             Exit Function
         End If
 
-        Ret1 = InStr(1, SearchString, _
+        NextPos = InStr(1, SearchString, _
                       SearchItem, Compare)
 
-        Do While Ret1
+        Do While NextPos
 
-            Ret2 = Ret1
-            Ret1 = InStr(Ret2 + 1, SearchString, _
+            LastPos = NextPos
+            NextPos = InStr(LastPos + 1, SearchString, _
                           SearchItem, Compare)
         Loop
 
-        If Ret1 Then
-            Ret2 = Ret1
+        If NextPos Then
+            LastPos = NextPos
         End If
 
-        FindLast = Ret2
+        FindLast = LastPos
 
     End Function
 
@@ -1984,10 +1978,10 @@ ErrorHandler:
 
         Dim Up As New clsUrlParser
         Dim strPage As String = Up.GetPageHTML(strSourceUrl)
-        Dim lngFirst, lngFirst2 As Integer
+        Dim lngFirst, lngSecond As Integer
         Dim ch As String
 
-        lngFirst2 = 0
+        lngSecond = 0
 
         ' The first occurrence of the link that is followed by a "</a>" is used. The cut starts at
         ' the URL itself, so an opening "<a href=" with the matching quote is put back before
@@ -1999,15 +1993,15 @@ ErrorHandler:
             strAnchorTitle = "{Not Found!!)"
         Else
 
-            lngFirst2 = InStr(lngFirst, strPage, "</a>", CompareMethod.Text)
+            lngSecond = InStr(lngFirst, strPage, "</a>", CompareMethod.Text)
 
-            While lngFirst2 = 0 And lngFirst > 0
+            While lngSecond = 0 And lngFirst > 0
                 lngFirst = InStr(lngFirst + 1, strPage, strLinkUrl, CompareMethod.Text)
-                If lngFirst > 0 Then lngFirst2 = InStr(lngFirst, strPage, "</a>", CompareMethod.Text)
+                If lngFirst > 0 Then lngSecond = InStr(lngFirst, strPage, "</a>", CompareMethod.Text)
             End While
 
-            If lngFirst2 > lngFirst And lngFirst > 0 Then
-                strPage = Mid(strPage, lngFirst, lngFirst2 - lngFirst)
+            If lngSecond > lngFirst And lngFirst > 0 Then
+                strPage = Mid(strPage, lngFirst, lngSecond - lngFirst)
                 ch = Mid(strPage, InStr(strPage, strLinkUrl, CompareMethod.Text) + strLinkUrl.Length, 1)
                 If ch = "'" Then
                     strPage = "<a href='" & strPage & "</a>"
@@ -2048,13 +2042,13 @@ ErrorHandler:
 
         Dim ParsePos As Long
 
-        Dim Url As New clsUrlParser
+        Dim UrlParser As New clsUrlParser
         Dim htmlPage As String
         Dim searchString As String = "http://www.google.com/search?hl=en&ie=UTF-8&nocalc=1&q=site:" & ParseDomain(strUrl)
 
-        htmlPage = Url.GetPageHTML(searchString)
+        htmlPage = UrlParser.GetPageHTML(searchString)
 
-        Url = Nothing
+        UrlParser = Nothing
 
         ' This uses the same result-count parsing as GetLinkCount: no match gives 0, a single-page
         ' view gives 1, a server error gives -1, and the error path gives 0.

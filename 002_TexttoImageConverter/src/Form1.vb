@@ -769,12 +769,10 @@ Public Class Form1
         End While
 
         Try
-            Dim fStyle As Drawing.Font
             ' The font is built after the loop because name, size and style arrive on separate
             ' lines. A missing size leaves 0, and the Font constructor then throws, which is
             ' reported below.
-            fStyle = New Drawing.Font(strFontName, dFontSize, CType(iFontStyle, Drawing.FontStyle))
-            txtPreview.Font = fStyle
+            txtPreview.Font = New Drawing.Font(strFontName, dFontSize, CType(iFontStyle, Drawing.FontStyle))
             txtPreview.ForeColor = cFontColor
             txtPreview.BackColor = picBackColor.BackColor
             txtPreview.Refresh()
