@@ -1410,7 +1410,7 @@ ErrorHandler:
         Dim UrlRS As Recordset
         Dim MoreSearch As Boolean
         Dim UrlId As Long
-        Dim RetVal, TempVal As Integer
+        Dim RetVal, TempPos As Integer
         Dim UrlParser As clsUrlParser
 
         DataCon = New Connection
@@ -1450,12 +1450,12 @@ ErrorHandler:
             strUrl = UrlParser.GetPageHTML("http://www.freelance-help.com/google-ranking-report/google.php?addr=" & Replace(strUrl, " ", "%20"))
             UrlParser = Nothing
 
-            TempVal = InStr(strUrl, "has Google PageRank ", CompareMethod.Text)
+            TempPos = InStr(strUrl, "has Google PageRank ", CompareMethod.Text)
 
-            If TempVal > 0 Then
+            If TempPos > 0 Then
                 ' The PR is the text between "has Google PageRank " and " out of ", with tags
                 ' stripped. A reading of 400 is treated as no value.
-                strUrl = Mid(strUrl, TempVal, InStr(TempVal, strUrl, " out of ", CompareMethod.Binary) - TempVal)
+                strUrl = Mid(strUrl, TempPos, InStr(TempPos, strUrl, " out of ", CompareMethod.Binary) - TempPos)
                 strUrl = RemoveHtml(strUrl)
                 RetVal = GetValue(strUrl)
                 If RetVal = 400 Then
