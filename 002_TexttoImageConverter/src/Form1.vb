@@ -396,7 +396,7 @@ Public Class Form1
                 ' The page number is zero-padded to the chosen width. With width 6, page 12
                 ' becomes "000012"; a longer number is not cut. Example name: folder, separator, prefix,
                 ' "000012", suffix, then the extension.
-                strFilename = strFilename & Format(nPageCount, New String("0", Convert.ToInt32(Me.txtPageCountLength.Value)))
+                strFilename = strFilename & Format(nPageCount, New String("0", Me.txtPageCountLength.Value))
                 strFilename = strFilename & Me.txtFilename_Suffix.Text
 
                 'Now convert the image and cleanup
